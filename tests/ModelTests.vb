@@ -4,7 +4,8 @@
 ''' </summary>
 Public Class ModelTests
     ''' <summary>
-    ''' Loads one entity with one set and the given attributes as the editor does, the flag set.
+    ''' Loads one entity with one set and the given attributes as the editor does, the flag set;
+    ''' the attempt to flag the first attribute deleted is one the load must ignore.
     ''' </summary>
     Private Shared Function Load(Entities As MyEntities, ParamArray Names() As String) As MyAttributeSet
         g_IgnoreDuringLoad = True
@@ -77,8 +78,9 @@ Public Class ModelTests
         AddHandler Closer.Tick, Sub()
                                     If Application.OpenForms.Count = 0 Then Return
                                     Closer.Stop()
-                                    Shown = Application.OpenForms(Application.OpenForms.Count - 1).Text
-                                    Application.OpenForms(Application.OpenForms.Count - 1).Close()
+                                    Dim Dialog As Form = Application.OpenForms(Application.OpenForms.Count - 1)
+                                    Shown = Dialog.Text
+                                    Dialog.Close()
                                 End Sub
         Closer.Start()
         Assert.Null(AttributeSet.Add("WIDTH", Inventor.ValueTypeEnum.kStringType, "x"))
