@@ -106,7 +106,7 @@ Friend Class MyAttributeSet
     ''' </summary>
     Default Public ReadOnly Property Item(indexKey As Integer) As MyAttribute
         Get
-            Return CType(List.Item((indexKey - 1)), MyAttribute)
+            Return CType(List.Item(indexKey - 1), MyAttribute)
         End Get
     End Property
     Public Property TreeNode As TreeNode

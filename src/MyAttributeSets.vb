@@ -63,7 +63,7 @@ Friend Class MyAttributeSets
     ''' </summary>
     Default Public ReadOnly Property Item(indexKey As Integer) As MyAttributeSet
         Get
-            Return CType(List.Item((indexKey - 1)), MyAttributeSet)
+            Return CType(List.Item(indexKey - 1), MyAttributeSet)
         End Get
     End Property
 

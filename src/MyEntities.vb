@@ -46,7 +46,7 @@ Friend Class MyEntities
     ''' </summary>
     Default Public ReadOnly Property Item(indexKey As Integer) As MyEntity
         Get
-            Return CType(List.Item((indexKey - 1)), MyEntity)
+            Return CType(List.Item(indexKey - 1), MyEntity)
         End Get
     End Property
     ''' <summary>
